@@ -138,9 +138,10 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Writes the column header to file 1 and records which result types are active on the
-    ''' instrument. The column order is Function, Input, Level, Freq/Phase, each by ascending
-    ''' channel, and it must match the order in which DoMeasurement appends values.
+    ''' Writes the column header to file 1, unless Append is checked, and records which result
+    ''' types are active on the instrument. The column order is Function, Input, Level,
+    ''' Freq/Phase, each by ascending channel, and it must match the order in which DoMeasurement
+    ''' appends values.
     ''' </summary>
     Private Sub PrintHeader()
         Dim InstrumentSelect As String
@@ -211,9 +212,11 @@ Public Class Form1
                 ' not with a fixed text.
                 Line = Line + Separator.ToString + SenseFunction + "(Ch1) / " + Unit
             End If
-            If IsTwoAnalyzers And Ch2CheckBox.Checked Then
-                Unit = UPVQuery("SENSe6:USERunit2?")
-                Unit = Unit.Substring(1, Unit.Length - 2)
+            If Ch2CheckBox.Checked Then
+                If IsTwoAnalyzers Then
+                    Unit = UPVQuery("SENSe6:USERunit2?")
+                    Unit = Unit.Substring(1, Unit.Length - 2)
+                End If
                 Line = Line + Separator.ToString + SenseFunction + "(Ch2) / " + Unit
             End If
             If Not IsTwoAnalyzers Then
@@ -291,7 +294,7 @@ Public Class Form1
                 End If
             End If
         End If
-        PrintLine(1, Line)
+        If Not AppendCheckBox.Checked Then PrintLine(1, Line)
     End Sub
 
     ''' <summary>
@@ -696,8 +699,8 @@ Public Class Form1
                 Separator = ","
             End If
             ' Index 4 of MillisecondsMultiplier is replaced by this interval just below, so a
-            ' length in Samples becomes a time limit of count × interval. Example: 5 seconds gives
-            ' 5 × 1000 = 5000 ms, and 10 samples then end the run 9 × 5000 = 45000 ms after
+            ' length in Samples becomes a time limit in intervals. Example: 5 seconds gives
+            ' 5 × 1000 = 5000 ms, and 10 samples then end the run 9.5 × 5000 = 47500 ms after
             ' StartTime. Convert.ToInt32 throws OverflowException once the product passes
             ' Int32.MaxValue, e.g. 600 hours = 2160000000 ms.
             Timer1.Interval = Convert.ToInt32(IntervalNumericUpDown.Value * _
@@ -708,11 +711,11 @@ Public Class Form1
                 FileOpen(1, FilePathTextBox.Text, OpenMode.Append, OpenAccess.Default, OpenShare.Default)
             Else
                 FileOpen(1, FilePathTextBox.Text, OpenMode.Output, OpenAccess.Default, OpenShare.Default)
-                ' The header is written only for a new file; appended rows go under whatever the
-                ' file already holds. PrintHeader also sets FunctionOn, InputOn, LevelOn and
-                ' FreqMode, which DoMeasurement reads to choose its columns.
-                PrintHeader()
             End If
+            ' The header is written only for a new file; appended rows go under whatever the
+            ' file already holds. PrintHeader also sets FunctionOn, InputOn, LevelOn and
+            ' FreqMode, which DoMeasurement reads to choose its columns.
+            PrintHeader()
             Timer1.Start()
             ' Reset before the first DoMeasurement, which increments it, so the first row is
             ' numbered 1.
@@ -729,11 +732,12 @@ Public Class Form1
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         If Running Then
-            Dim LengthOfRecording As Long
+            Dim LengthOfRecording As Double
             If LengthComboBox.SelectedIndex = 4 Then
-                ' The first sample is taken in StartButton_Click before any tick, so one interval
-                ' fewer is waited. With 10 samples the limit is 9 intervals.
-                LengthOfRecording = Convert.ToInt64(LengthNumericUpDown.Value - 1)
+                ' The first sample is taken in StartButton_Click before any tick, so the last of 10
+                ' samples is due at 9 intervals. Ticks come a few milliseconds late or early, so
+                ' the limit lies half an interval after it, at 9.5 intervals.
+                LengthOfRecording = Convert.ToDouble(LengthNumericUpDown.Value) - 0.5
             Else
                 LengthOfRecording = Convert.ToInt64(LengthNumericUpDown.Value)
             End If
