@@ -23,8 +23,9 @@ Namespace UPx
             End If
             Answers = New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
             For Each Line As String In File.ReadAllLines(SetupPath)
-                Dim Gap As Integer = Line.Trim.IndexOf(" "c)
-                If Gap > 0 Then Answers(Line.Trim.Substring(0, Gap)) = Line.Trim.Substring(Gap + 1).Trim
+                Line = Line.Trim
+                Dim Gap As Integer = Line.IndexOf(" "c)
+                If Gap > 0 Then Answers(Line.Substring(0, Gap)) = Line.Substring(Gap + 1).Trim
             Next
             Replies.Clear()
             Errors.Clear()
@@ -40,7 +41,7 @@ Namespace UPx
                         Replies.Enqueue(If(Errors.Count > 0, Errors.Dequeue(), "0,""No error"""))
                     ElseIf Answers.ContainsKey(Message) Then
                         Dim Values() As String = Answers(Message).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
-                        Replies.Enqueue(If(Values.Length = 0, String.Empty, Values(Math.Max(Measurements - 1, 0) Mod Values.Length)))
+                        Replies.Enqueue(Values(Math.Max(Measurements - 1, 0) Mod Values.Length))
                     Else
                         Replies.Enqueue(String.Empty)
                         Errors.Enqueue(UndefinedHeader)

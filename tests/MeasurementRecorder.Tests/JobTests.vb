@@ -18,7 +18,7 @@ Public Class JobTests
 
     <Fact>
     Sub BrowsePutsThePathChosenInTheSaveDialogIntoTheFileBox()
-        Dim Chosen As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString + ".csv")
+        Dim Chosen As String = NewFile("csv")
         WithForm(Sub(Form)
                      SaveAs = Chosen
                      Form.FileBrowseButton.PerformClick()
@@ -48,7 +48,7 @@ Public Class JobTests
                      UseInstrument("SENSe:DATA2? 0.25 3E+38 0.5")
                      Choose(Form, "12", "FP")
                      Form.AbsoluteTimeRadioButton.Checked = True
-                     Dim Recording As String = Start(Form, 3, "Samples", "txt")
+                     Dim Recording As String = Start(Form, 3, "Samples", NewFile("txt"))
                      Assert.Equal("Running", Form.StateTextBox.Text)
                      PumpUntil(Function() Form.StateTextBox.Text = "Stopped")
                      Dim Lines() As String = File.ReadAllLines(Recording)
@@ -68,12 +68,9 @@ Public Class JobTests
                      UseInstrument()
                      Choose(Form, "1", "FILP")
                      Form.AppendCheckBox.Checked = True
-                     Dim Recording As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString + ".csv")
+                     Dim Recording As String = NewFile("csv")
                      File.WriteAllText(Recording, "earlier recording" + vbCrLf)
-                     Form.FilePathTextBox.Text = Recording
-                     Form.IntervalComboBox.SelectedIndex = 0
-                     Form.LengthComboBox.SelectedItem = "Samples"
-                     Form.StartButton.PerformClick()
+                     Start(Form, 1, "Samples", Recording)
                      PumpUntil(Function() Form.StateTextBox.Text = "Stopped")
                      Dim Lines() As String = File.ReadAllLines(Recording)
                      Assert.Equal(2, Lines.Length)

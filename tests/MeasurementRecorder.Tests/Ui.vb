@@ -150,12 +150,17 @@ Friend Module Ui
         Form.FreqCheckBox.Checked = Results.Contains("P")
     End Sub
 
+    ''' <summary>A path for a file that does not exist yet, ending in Extension.</summary>
+    Function NewFile(ByVal Extension As String) As String
+        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString + "." + Extension)
+    End Function
+
     ''' <summary>
-    ''' Sets a new file, an interval of one second and the length, then clicks Start. The file ends
-    ''' in "txt" or "csv" as Extension says.
+    ''' Sets the file, a new .csv one unless Recording names it, an interval of one second and the
+    ''' length, then clicks Start.
     ''' </summary>
-    Function Start(ByVal Form As Form1, ByVal Length As Integer, ByVal LengthUnit As String, Optional ByVal Extension As String = "csv") As String
-        Dim Recording As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString + "." + Extension)
+    Function Start(ByVal Form As Form1, ByVal Length As Integer, ByVal LengthUnit As String, Optional ByVal Recording As String = Nothing) As String
+        If Recording Is Nothing Then Recording = NewFile("csv")
         Form.FilePathTextBox.Text = Recording
         Form.IntervalComboBox.SelectedIndex = 0
         Form.LengthNumericUpDown.Value = Length
