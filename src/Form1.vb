@@ -18,6 +18,7 @@ Public Class Form1
     ''' </summary>
     Private MillisecondsMultiplier() As Integer = {1000, 60000, 3600000, 86400000, 1}
     Private Separator As Char
+    Private ResultCulture As Globalization.CultureInfo
     Private Index As Integer = 0
     Private MeasurementOngoing As Boolean = False
     Private TimeFormat As String = "dd.MM.yyyy HH:mm:ss.f"
@@ -332,9 +333,10 @@ Public Class Form1
                         ResultString = NaNString
                     Else
                         Res = Val(Answer)
-                        ' ToString uses the current culture, so the decimal separator in the file
-                        ' follows the system settings.
-                        ResultString = Res.ToString(ResultFormat)
+                        ' ResultCulture is the current culture for a tab-separated file, so its
+                        ' decimal separator follows the system settings, and the invariant culture
+                        ' for a comma-separated one, whose values must not hold a decimal comma.
+                        ResultString = Res.ToString(ResultFormat, ResultCulture)
                     End If
                     Line = Line + Separator.ToString + ResultString
                 End If
@@ -348,7 +350,7 @@ Public Class Form1
                         ResultString = NaNString
                     Else
                         Res = Val(Answer)
-                        ResultString = Res.ToString(ResultFormat)
+                        ResultString = Res.ToString(ResultFormat, ResultCulture)
                     End If
                     Line = Line + Separator.ToString + ResultString
                 End If
@@ -362,7 +364,7 @@ Public Class Form1
                         ResultString = NaNString
                     Else
                         Res = Val(Answer)
-                        ResultString = Res.ToString(ResultFormat)
+                        ResultString = Res.ToString(ResultFormat, ResultCulture)
                     End If
                     Line = Line + Separator.ToString + ResultString
                 End If
@@ -376,7 +378,7 @@ Public Class Form1
                         ResultString = NaNString
                     Else
                         Res = Val(Answer)
-                        ResultString = Res.ToString(ResultFormat)
+                        ResultString = Res.ToString(ResultFormat, ResultCulture)
                     End If
                     Line = Line + Separator.ToString + ResultString
                 End If
@@ -681,7 +683,7 @@ Public Class Form1
     Private Sub StartButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartButton.Click
         Dim Check As Boolean = True
         EnableControls(False)
-        ConnectUPV()
+        Check = ConnectUPV()
         If SetupCheckBox.Checked Then Check = CheckSetup()
         If Check Then
             StateTextBox.Text = "Running"
@@ -695,8 +697,10 @@ Public Class Form1
             ' .csv or one ending in "TXT", gets commas.
             If FilePathTextBox.Text.EndsWith("txt") Then
                 Separator = ControlChars.Tab
+                ResultCulture = Globalization.CultureInfo.CurrentCulture
             Else
                 Separator = ","
+                ResultCulture = Globalization.CultureInfo.InvariantCulture
             End If
             ' Index 4 of MillisecondsMultiplier is replaced by this interval just below, so a
             ' length in Samples becomes a time limit in intervals. Example: 5 seconds gives

@@ -114,6 +114,7 @@ Public Class JobTests
     ''' <summary>
     ''' The setup lacks channel 2's Function reading, so every row raises an instrument error. Each
     ''' message box is held open past the interval, so the tick after the second row comes late.
+    ''' Without the instrument, Start records nothing.
     ''' </summary>
     <Fact>
     Sub InstrumentErrorsAreShownAndListedInRedUntilTheNextStartAndLateRowsWarn()
@@ -132,6 +133,11 @@ Public Class JobTests
                      Start(Form, 1, "Minutes")
                      Assert.Equal(String.Empty, Form.ErrorTextBox.Text)
                      Assert.Equal(Drawing.SystemColors.Control, Form.ErrorTextBox.BackColor)
+                     Form.StopButton.PerformClick()
+                     UseInstrument(Nothing)
+                     Dim Recording As String = Start(Form, 1, "Minutes")
+                     Assert.StartsWith("Connect to UPV firmware failed.", Messages.Last)
+                     Assert.False(File.Exists(Recording))
                  End Sub)
     End Sub
 

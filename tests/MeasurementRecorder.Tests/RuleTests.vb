@@ -31,7 +31,10 @@ Public Class RuleTests
                  End Sub)
     End Sub
 
-    ''' <summary>Every row of the file must have as many fields as its header.</summary>
+    ''' <summary>
+    ''' Every row of the file must have as many fields as its header, also where the culture writes
+    ''' a decimal comma.
+    ''' </summary>
     <Theory>
     <InlineData("SENSe3:FUNCtion? FQPH", "12", "P", "Freq_Phase(Ch1) / Hz,Freq_Phase(Ch2) / deg")>
     <InlineData("INSTrument2? DIG|SENSe3:FUNCtion? FQGR", "12", "FP", "Fct(Ch1) / V,Fct(Ch2) / mV,Freq_Phase(Ch1) / Hz,Freq_Phase(Ch2) / deg")>
@@ -44,6 +47,7 @@ Public Class RuleTests
         WithForm(Sub(Form)
                      UseInstrument(Changes.Split("|"c))
                      Choose(Form, Channels, Results)
+                     Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
                      Dim Recording As String = Start(Form, 1, "Minutes")
                      Form.StopButton.PerformClick()
                      Dim Lines() As String = File.ReadAllLines(Recording)

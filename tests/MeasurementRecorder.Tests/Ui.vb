@@ -34,12 +34,13 @@ Friend Module Ui
 
     ''' <summary>
     ''' Makes Form1 as Sub Main makes it, shows it and hands it to Body; afterwards stops a
-    ''' recording that is still running and closes the window.
+    ''' recording that is still running, closes the window and gives back the culture.
     ''' </summary>
     Sub WithForm(ByVal Body As Action(Of Form1))
         Dim Failure As ExceptionDispatchInfo = Nothing
         Using Done As New ManualResetEventSlim
             Work.Add(Sub()
+                         Dim Culture As Globalization.CultureInfo = Thread.CurrentThread.CurrentCulture
                          Messages.Clear()
                          HoldMessages = TimeSpan.Zero
                          Current = New Form1
@@ -55,6 +56,7 @@ Friend Module Ui
                          Finally
                              If Current.StopButton.Enabled Then Current.StopButton.PerformClick()
                              Current.Dispose()
+                             Thread.CurrentThread.CurrentCulture = Culture
                              User.Dispose()
                              Application.DoEvents()
                              Done.Set()
