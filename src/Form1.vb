@@ -416,9 +416,9 @@ Public Class Form1
         Dim Answer As String
         Dim Instrument As String
         Dim ch As Integer
-        Dim NumberOfSRUs As Boolean
+        Dim HigherChannelChecked As Boolean
         CheckSetup = True
-        NumberOfSRUs = False
+        HigherChannelChecked = False
         Try
             Instrument = UPVQuery("INSTrument2?")
             Select Case Instrument
@@ -437,11 +437,11 @@ Public Class Form1
                         MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         CheckSetup = False
                     End If
-                    ' NumberOfSRUs becomes True if any channel from 3 to 8 is checked.
+                    ' HigherChannelChecked becomes True if any channel from 3 to 8 is checked.
                     For ch = 2 To 7
-                        NumberOfSRUs = NumberOfSRUs Or ChannelCheckBox(ch).Checked
+                        HigherChannelChecked = HigherChannelChecked Or ChannelCheckBox(ch).Checked
                     Next
-                    If NumberOfSRUs Then
+                    If HigherChannelChecked Then
                         MessageBox.Show("Analog analyzer supports only channels 1 and 2." + ControlChars.CrLf _
                         + "Select another analyzer or uncheck higher channels!", Me.Text, _
                         MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -491,9 +491,9 @@ Public Class Form1
                                 CheckSetup = False
                             End If
                             For ch = 2 To 7
-                                NumberOfSRUs = NumberOfSRUs Or ChannelCheckBox(ch).Checked
+                                HigherChannelChecked = HigherChannelChecked Or ChannelCheckBox(ch).Checked
                             Next
-                            If NumberOfSRUs Then
+                            If HigherChannelChecked Then
                                 MessageBox.Show("Digital analyzer supports only channels 1 and 2." + ControlChars.CrLf _
                                 + "Select another analyzer or uncheck higher channels!", Me.Text, _
                                 MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -502,9 +502,9 @@ Public Class Form1
                         Case "JPH"
                             ' Only checkbox index 0, channel 1, may be checked in this mode.
                             For ch = 1 To 7
-                                NumberOfSRUs = NumberOfSRUs Or ChannelCheckBox(ch).Checked
+                                HigherChannelChecked = HigherChannelChecked Or ChannelCheckBox(ch).Checked
                             Next
-                            If NumberOfSRUs Then
+                            If HigherChannelChecked Then
                                 MessageBox.Show("Jitter/Phase measurement supports only channel 1." + ControlChars.CrLf _
                                 + "Uncheck higher channels!", Me.Text, _
                                 MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -512,9 +512,9 @@ Public Class Form1
                             End If
                         Case "CINP"
                             For ch = 1 To 7
-                                NumberOfSRUs = NumberOfSRUs Or ChannelCheckBox(ch).Checked
+                                HigherChannelChecked = HigherChannelChecked Or ChannelCheckBox(ch).Checked
                             Next
-                            If NumberOfSRUs Then
+                            If HigherChannelChecked Then
                                 MessageBox.Show("Common/Input measurement supports only channel 1." + ControlChars.CrLf _
                                 + "Uncheck higher channels!", Me.Text, _
                                 MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -537,9 +537,9 @@ Public Class Form1
                         CheckSetup = False
                     End If
                     For ch = 2 To 7
-                        NumberOfSRUs = NumberOfSRUs Or ChannelCheckBox(ch).Checked
+                        HigherChannelChecked = HigherChannelChecked Or ChannelCheckBox(ch).Checked
                     Next
-                    If NumberOfSRUs Then
+                    If HigherChannelChecked Then
                         MessageBox.Show("I2S analyzer supports only channels 1 and 2." + ControlChars.CrLf _
                         + "Select another analyzer or uncheck higher channels!", Me.Text, _
                         MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -559,9 +559,9 @@ Public Class Form1
                         End If
                     Next
                     For ch = 2 To 7
-                        NumberOfSRUs = NumberOfSRUs Or ChannelCheckBox(ch).Checked
+                        HigherChannelChecked = HigherChannelChecked Or ChannelCheckBox(ch).Checked
                     Next
-                    If NumberOfSRUs Then
+                    If HigherChannelChecked Then
                         MessageBox.Show("USI dual channel analyzer supports only channels 1 and 2." + ControlChars.CrLf _
                         + "Select another analyzer or uncheck higher channels!", Me.Text, _
                         MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -595,9 +595,9 @@ Public Class Form1
                         End If
                     Next
                     For ch = 4 To 7
-                        NumberOfSRUs = NumberOfSRUs Or ChannelCheckBox(ch).Checked
+                        HigherChannelChecked = HigherChannelChecked Or ChannelCheckBox(ch).Checked
                     Next
-                    If NumberOfSRUs Then
+                    If HigherChannelChecked Then
                         MessageBox.Show("Digital bitstream analyzer supports only channels 1 to 4." + ControlChars.CrLf _
                         + "Select another analyzer or uncheck higher channels!", Me.Text, _
                         MessageBoxButtons.OK, MessageBoxIcon.Warning)
