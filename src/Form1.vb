@@ -147,15 +147,15 @@ Public Class Form1
     Private Sub PrintHeader()
         Dim InstrumentSelect As String
         Dim Line As String = "Index" + Separator.ToString + "Time"
-        Dim Unit, ChString As String
+        Dim Unit, PhaseUnit As String
         Dim i As Integer
-        Dim NRes As Byte
+        Dim ReferenceChannel As Byte
         InstrumentSelect = UPVQuery("INSTrument2?")
         Dim SenseFunction As String = UPVQuery("SENSe:Function?")
         FunctionOn = Not (SenseFunction = "OFF")
         ' ANLG, DIG and I2SB report channel 2 through separate USERunit2 queries. For the other
         ' analyzers all channels share the unit read for channel 1.
-        Dim IsTwoAnalyzers As Boolean = InstrumentSelect = "ANLG" Or _
+        Dim IsTwoChannelAnalyzer As Boolean = InstrumentSelect = "ANLG" Or _
             InstrumentSelect = "DIG" Or InstrumentSelect = "I2SB"
         If FunctionCheckBox.Checked And FunctionOn Then
             If Ch1CheckBox.Checked Then
@@ -166,13 +166,13 @@ Public Class Form1
                 Line = Line + Separator.ToString + "Fct(Ch1) / " + Unit
             End If
             If Ch2CheckBox.Checked Then
-                If IsTwoAnalyzers Then
+                If IsTwoChannelAnalyzer Then
                     Unit = UPVQuery("SENSe:USERunit2?")
                     Unit = Unit.Substring(1, Unit.Length - 2)
                 End If
                 Line = Line + Separator.ToString + "Fct(Ch2) / " + Unit
             End If
-            If Not IsTwoAnalyzers Then
+            If Not IsTwoChannelAnalyzer Then
                 For i = 2 To 7
                     If ChannelCheckBox(i).Checked Then
                         Line = Line + Separator.ToString + "Fct(Ch" + (i + 1).ToString + ") / " + Unit
@@ -189,13 +189,13 @@ Public Class Form1
                 Line = Line + Separator.ToString + "Inp(Ch1) / " + Unit
             End If
             If Ch2CheckBox.Checked Then
-                If IsTwoAnalyzers Then
+                If IsTwoChannelAnalyzer Then
                     Unit = UPVQuery("SENSe2:USERunit2?")
                     Unit = Unit.Substring(1, Unit.Length - 2)
                 End If
                 Line = Line + Separator.ToString + "Inp(Ch2) / " + Unit
             End If
-            If Not IsTwoAnalyzers Then
+            If Not IsTwoChannelAnalyzer Then
                 For i = 2 To 7
                     If ChannelCheckBox(i).Checked Then
                         Line = Line + Separator.ToString + "Inp(Ch" + (i + 1).ToString + ") / " + Unit
@@ -214,13 +214,13 @@ Public Class Form1
                 Line = Line + Separator.ToString + SenseFunction + "(Ch1) / " + Unit
             End If
             If Ch2CheckBox.Checked Then
-                If IsTwoAnalyzers Then
+                If IsTwoChannelAnalyzer Then
                     Unit = UPVQuery("SENSe6:USERunit2?")
                     Unit = Unit.Substring(1, Unit.Length - 2)
                 End If
                 Line = Line + Separator.ToString + SenseFunction + "(Ch2) / " + Unit
             End If
-            If Not IsTwoAnalyzers Then
+            If Not IsTwoChannelAnalyzer Then
                 For i = 2 To 7
                     If ChannelCheckBox(i).Checked Then
                         Line = Line + Separator.ToString + SenseFunction + "(Ch" + (i + 1).ToString + ") / " + Unit
@@ -241,7 +241,7 @@ Public Class Form1
                 FreqMode = 3
         End Select
         If FreqCheckBox.Checked = True And FreqMode > 0 Then
-            If IsTwoAnalyzers Then
+            If IsTwoChannelAnalyzer Then
                 If Ch1CheckBox.Checked Then
                     Unit = UPVQuery("SENSe3:FREQuency:USERunit?")
                     Unit = Unit.Substring(1, Unit.Length - 2)
@@ -269,7 +269,7 @@ Public Class Form1
                 SenseFunction = UPVQuery("SENSe:REFerence:CHANnel?")
                 ' Skips the first two characters of the reply and rounds the rest, e.g. "CH3"
                 ' gives 3. Val returns 0 for non-numeric text, and 0 matches no channel.
-                NRes = Math.Round(Val(SenseFunction.Substring(2)))
+                ReferenceChannel = Math.Round(Val(SenseFunction.Substring(2)))
                 Unit = UPVQuery("SENSe3:FREQuency:USERunit?")
                 Unit = Unit.Substring(1, Unit.Length - 2)
                 If FreqMode = 1 Then
@@ -279,16 +279,16 @@ Public Class Form1
                         End If
                     Next
                 Else
-                    ChString = UPVQuery("SENSe3:PHASe:USERunit?")
-                    ChString = ChString.Substring(1, ChString.Length - 2)
-                    ' In phase modes only the reference channel NRes is labelled with the
-                    ' frequency unit; every other checked channel gets the phase unit.
+                    PhaseUnit = UPVQuery("SENSe3:PHASe:USERunit?")
+                    PhaseUnit = PhaseUnit.Substring(1, PhaseUnit.Length - 2)
+                    ' In phase modes only the reference channel is labelled with the frequency unit;
+                    ' every other checked channel gets the phase unit.
                     For i = 0 To 7
                         If ChannelCheckBox(i).Checked Then
-                            If i + 1 = NRes Then
+                            If i + 1 = ReferenceChannel Then
                                 Line = Line + Separator.ToString + "Freq_Phase(Ch" + (i + 1).ToString + ") / " + Unit
                             Else
-                                Line = Line + Separator.ToString + "Freq_Phase(Ch" + (i + 1).ToString + ") / " + ChString
+                                Line = Line + Separator.ToString + "Freq_Phase(Ch" + (i + 1).ToString + ") / " + PhaseUnit
                             End If
                         End If
                     Next
