@@ -681,7 +681,7 @@ Public Class Form1
     End Sub
 
     Private Sub StartButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartButton.Click
-        Dim Check As Boolean = True
+        Dim Check As Boolean
         EnableControls(False)
         Check = ConnectUPV()
         If SetupCheckBox.Checked Then Check = CheckSetup()
